@@ -49,6 +49,10 @@ Partial Public Class OBJImg
     Private Const BASESIZE_WIDTH As Integer = 240
     Private Const SIZE_STRING As String = "_LMResized_"
     Private imgOutputSizes As New Dictionary(Of IMAGE_OUTPUT_SIZE, Integer)
+    ''' <summary>
+    ''' The picture files that GenerateSmallerImage and ResizeImageFileForHTML may resize.
+    ''' </summary>
+    Private validExtensions As New List(Of String) From {".jpg", ".jpeg", ".png", ".gif", ".bmp", ".tif", ".tiff"}
 
     Public m_imageSizing As IMAGE_SIZING = IMAGE_SIZING.BESTFIT
 
@@ -464,7 +468,7 @@ Partial Public Class OBJImg
             If alist Is Nothing Then
                 alistCnt = 0
             Else
-                For Each str In alist
+                For Each str As String In alist
                     If str = lAction Then
                         amodif = True
                         Exit For
@@ -486,7 +490,7 @@ Partial Public Class OBJImg
             'on verifie que l'action existe dans le script
             amodif = False
             If Not alist Is Nothing Then
-                For Each str In alist
+                For Each str As String In alist
                     If str = lAction Then
                         amodif = True
                         Exit For
@@ -1435,6 +1439,19 @@ Partial Public Class OBJImg
 
     End Sub
 
+    ''' <summary>
+    ''' The src of the exported image: a web address as it is, otherwise the exported copy's path
+    ''' relative to WebPath, found as ResizeImageFileForHTML finds it. On a mobile page a much
+    ''' larger picture is named by its resized copy.
+    ''' </summary>
+    Public Function GetImageFilenameForHTML() As String
+        Dim lNewFilePath As String = m_filename
+        If m_filename = "" Or m_filename.ToUpper().StartsWith("HTTP") Then Return m_filename
+        If m_filename.IndexOf(m_kernel.WebPath) < 0 Then m_kernel.GetExportName(m_filename, lNewFilePath)
+        If m_kernel.isjQueryMobileVersion() Then lNewFilePath = GenerateSmallerImage(lNewFilePath)
+        Return lNewFilePath.Substring(lNewFilePath.IndexOf(m_kernel.WebPath) + m_kernel.WebPath.Length).TrimStart("\"c, "/"c).Replace("\", "/")
+    End Function
+
     Public Overrides Function ExportHTMLLayoutObjectPre(ByVal fio As KernFileIO.KernFileIO, ByVal strFrameStart As String, ByVal strFrameEnd As String, ByVal alt As String, ByVal userid As String, ByRef tab As Integer) As Boolean
 
         Dim filename As String = GetImageFilenameForHTML()
@@ -1860,7 +1877,7 @@ Partial Public Class OBJImg
         Dim defValue As String = ""
 
         Try
-            If (jsonDataContent.Contains("imgFile") AndAlso CStr(jsonDataContent("imgFile")) <> "NULL") Then
+            If (jsonDataContent.ContainsKey("imgFile") AndAlso CStr(jsonDataContent("imgFile")) <> "NULL") Then
                 m_filename = m_kernel.FileToAbsolutePath(CStr(jsonDataContent("imgFile")))
                 ' Property-bag paths may use forward slashes, and these are turned into
                 ' backslashes for the file calls.
@@ -1869,7 +1886,7 @@ Partial Public Class OBJImg
         Catch
         End Try
 
-        If (jsonDataContent.Contains("masks")) Then
+        If (jsonDataContent.ContainsKey("masks")) Then
             Dim tmpMasks() As CMask
             Dim masksJSON As LitJson.JsonData = jsonDataContent("masks")
 

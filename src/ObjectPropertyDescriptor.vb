@@ -1,6 +1,13 @@
 Imports LMWebCreatorKernelRes10
 Public Class ObjectPropertyDescriptor
     Inherits GlobalizedBaseObjectPropertyDescriptor
+    Public m_img As OBJImg
+
+    Public Sub New(ByVal pd As System.ComponentModel.PropertyDescriptor, ByVal img As OBJImg)
+        MyBase.New(pd)
+        m_img = img
+    End Sub
+
     Public Overrides ReadOnly Property IsReadOnly As Boolean
         Get
             'force read-only for AspectRatio property when KeepRatio personal property is set to True

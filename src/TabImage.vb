@@ -28,6 +28,51 @@ Public Class TabImage
       AddHandler butUrl.Click, AddressOf butUrl_Click
     End Sub
 
+    Public Sub New(ByVal objmanage As OBJImg, ByVal obj As CLMObject)
+      Me.New()
+      m_img = objmanage
+      m_objwrp = obj
+      m_objwrp.GetKernel(m_kernel)
+    End Sub
+
+    Public Sub Init()
+      FillImageTab()
+      UpdateMaskColors()
+      m_blnInitDone = True
+    End Sub
+
+    ''' <summary>
+    ''' Shows the element's values. The ready flag is held off meanwhile, so no handler takes the
+    ''' filling for a change.
+    ''' </summary>
+    Public Sub FillImageTab()
+      Dim ready As Boolean = m_blnInitDone
+      Dim mobile As Boolean = m_kernel.isjQueryMobileVersion()
+      m_blnInitDone = False
+      txtFilename.Text = m_img.Filename
+      If mobile Then
+        chkKeepAspect.Checked = (m_img.m_imageSizing <> OBJImg.IMAGE_SIZING.STRETCH)
+      Else
+        chkKeepAspect.Checked = (m_img.m_keepratio = 1)
+      End If
+      ComboBorderLineStyle.SelectedIndex = m_img.m_border_style
+      PanelBorder.Enabled = (m_img.m_border_style <> 0)
+      TextBorderThickness.Text = m_img.m_border_thickness
+      UcLibColorBorder.Couleur = m_img.m_border_color
+      CheckBorderRadius.Checked = m_img.m_border_radius_check
+      CheckShadow.Checked = m_img.m_shadow_check
+      chkExpandOnClick.Checked = m_img.m_expandonclick
+      panelExpandOnClick.Enabled = m_img.m_expandonclick
+      TextExpWidth.Text = m_img.m_PopupW
+      TextExpHeight.Text = m_img.m_PopupH
+      chkCanBeParent.Checked = m_objwrp.IsCanBeParent
+      ComboBoxOutputSize.SelectedIndex = m_img.m_imgOutputSize
+      ' The popup exists only on classic pages, the output sizes only on mobile ones.
+      panBorderParamsWC.Visible = Not mobile
+      PanelOutputSize.Visible = mobile
+      m_blnInitDone = ready
+    End Sub
+
     Private Sub UpdatePreview()
       m_kernel.ReflectPropertyChange(m_objwrp.objectname)
     End Sub
@@ -85,9 +130,45 @@ Public Class TabImage
     End Function
 
     Public Sub butFNSelUp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles butFNSelUp.Click
+      SetImageFile(OpenFile.GetImageFile(Me, txtFilename.Text, True))
+    End Sub
+
+    ''' <summary>
+    ''' Picks the picture from the host's picture library instead of the disk.
+    ''' </summary>
+    Private Sub btnSelFromLib_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+      SetImageFile(OpenFile.GetImageFile(Me, txtFilename.Text, False))
+    End Sub
+
+    Private Sub butUrl_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+      SetImageFile(InputBox("Web address of the picture:", "URL", txtFilename.Text))
+    End Sub
+
+    ''' <summary>
+    ''' Adds a mask from the project's masks folder. The picture shown so far becomes the source
+    ''' that the masks are painted over, as ReGenerate draws them when there is no file.
+    ''' </summary>
+    Private Sub butMask_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+      Dim maskfile As String = OpenFile.GetImageFile(Me, m_kernel.FileToAbsolutePath("./masks/"), True)
+      If maskfile = "" Then Exit Sub
+      m_kernel.PushUndoModifyObject(m_objwrp, False)
+      Dim c As New CMask
+      c.filename = maskfile
+      c.maskcolor.name = "GlobalColor" & (m_img.m_masks.Count + 1)
+      If m_img.m_masks.Count = 0 Then
+        m_img.m_srcfilename = m_img.m_filename
+        m_img.m_filename = ""
+      End If
+      m_img.m_masks = m_img.m_masks.Concat({c}).ToArray()
+      m_img.ReGenerate()
+      FillImageTab()
+      UpdateMaskColors()
+      UpdatePreview()
+    End Sub
+
+    Private Sub SetImageFile(ByVal filename As String)
       Dim rtmp As Rectangle
 
-      Dim filename As String = OpenFile.GetImageFile(Me, txtFilename.Text, True)
       ' An empty name means the dialog was cancelled. Picking the current file again is also
       ' ignored, so no undo entry is pushed in either case.
       Select Case filename
