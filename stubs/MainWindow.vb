@@ -45,6 +45,7 @@ Namespace HostStandIn
         Public Sub New(ByVal mobile As Boolean, ByVal pagefile As String, ByVal bagfile As String)
             Dim w, h, x, y As Integer
             m_pagefile = IO.Path.GetFullPath(pagefile)
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(m_pagefile))
             m_kernel = New CLMKernel(mobile, IO.Path.GetDirectoryName(m_pagefile))
             m_kernel.PageFilename = m_pagefile
             m_objwrp = New CLMObject(m_kernel, "Img1", "LMIMG.DLL", Nothing)

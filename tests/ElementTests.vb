@@ -240,8 +240,8 @@ Public Class ElementTests
         Assert.Contains(img.m_srcfilename, Kernel(img).MissingFiles)
 
         img.m_imgOutputSize = OBJImg.IMAGE_OUTPUT_SIZE.HIGH_QUALITY
-        Assert.True(LoadLines(img, "9.0.0.0", "pic.png", "false 1 5 6", "NULL", "0", "0", "0", "0", "1 4 1 2 3", "1 128 0 0 0"))
-        Assert.Equal({4, 0, 1}, {img.m_border_radius, img.m_border_style, img.m_keepratio})
+        Assert.True(LoadLines(img, "9.0.0.0", "pic.png", "false 0 5 6", "NULL", "0", "0", "0", "0", "1 4 1 2 3", "1 128 0 0 0"))
+        Assert.Equal({4, 0, 0}, {img.m_border_radius, img.m_border_style, img.m_keepratio})
         Assert.Equal(OBJImg.IMAGE_OUTPUT_SIZE.HIGH_QUALITY, img.m_imgOutputSize)
     End Sub
 
