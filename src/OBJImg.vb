@@ -1664,6 +1664,7 @@ Partial Public Class OBJImg
         img.m_shadow_blur = img2.m_shadow_blur
         img.m_shadowcolor = img2.m_shadowcolor
         img.m_imageSizing = img2.m_imageSizing
+        img.m_imgOutputSize = img2.m_imgOutputSize
         img.m_bmp = img2.m_bmp
     End Sub
 

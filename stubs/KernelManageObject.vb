@@ -136,22 +136,11 @@ Namespace KernelManageObject
         Protected Overridable Sub ApplyPropertyBagToObject(ByRef jsonDataContent As LitJson.JsonData)
             Dim wrp As CLMObject = CType(m_privateobjectwrp, CLMObject)
             If wrp Is Nothing OrElse jsonDataContent Is Nothing OrElse Not jsonDataContent.IsObject Then Exit Sub
-            If jsonDataContent.ContainsKey("x") Then wrp.x = JsonToInt(jsonDataContent("x"))
-            If jsonDataContent.ContainsKey("y") Then wrp.y = JsonToInt(jsonDataContent("y"))
-            If jsonDataContent.ContainsKey("w") Then wrp.w = JsonToInt(jsonDataContent("w"))
-            If jsonDataContent.ContainsKey("h") Then wrp.h = JsonToInt(jsonDataContent("h"))
+            If jsonDataContent.ContainsKey("x") Then wrp.x = CInt(jsonDataContent("x").ToString())
+            If jsonDataContent.ContainsKey("y") Then wrp.y = CInt(jsonDataContent("y").ToString())
+            If jsonDataContent.ContainsKey("w") Then wrp.w = CInt(jsonDataContent("w").ToString())
+            If jsonDataContent.ContainsKey("h") Then wrp.h = CInt(jsonDataContent("h").ToString())
         End Sub
-
-        Private Shared Function JsonToInt(ByVal d As LitJson.JsonData) As Integer
-            Select Case d.GetJsonType()
-                Case LitJson.JsonType.Int : Return CType(d, Integer)
-                Case LitJson.JsonType.Long : Return CInt(CType(d, Long))
-                Case LitJson.JsonType.Double : Return CInt(CType(d, Double))
-                Case LitJson.JsonType.String
-                    Return CInt(Double.Parse(CType(d, String), Globalization.CultureInfo.InvariantCulture))
-            End Select
-            Return 0
-        End Function
 
         ' The host's way into the protected property-bag handler.
         Public Sub ApplyPropertyBag(ByVal json As String)

@@ -431,10 +431,12 @@ Public Class ElementTests
         img.m_shadow_check = True
         img.m_expandonclick = True
         img.m_masks = {New CMask()}
+        img.m_imgOutputSize = OBJImg.IMAGE_OUTPUT_SIZE.HIGH_QUALITY
         Dim copy As OBJImg = NewImage(False, Kernel(img).ProjectFolder)
         copy.CopyFrom(img)
         Assert.Equal(img.m_filename, copy.m_filename)
         Assert.Equal(5, copy.m_border_style)
+        Assert.Equal(OBJImg.IMAGE_OUTPUT_SIZE.HIGH_QUALITY, copy.m_imgOutputSize)
         Assert.True(copy.m_shadow_check And copy.m_expandonclick And copy.m_bmp.Active())
         Assert.Same(img.m_masks, copy.m_masks)
     End Sub
