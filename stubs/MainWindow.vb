@@ -104,9 +104,10 @@ Namespace HostStandIn
 
         Private Sub CanvasPaint(ByVal sender As Object, ByVal e As PaintEventArgs)
             m_element.Draw(e.Graphics, m_objwrp.x, m_objwrp.y, m_objwrp.w, m_objwrp.h)
-            Dim thumb As New Bitmap(64, 48)
-            m_element.DrawThumbnail(Graphics.FromImage(thumb), 64, 48)
-            e.Graphics.DrawImage(thumb, canvas.Width - 70, 6)
+            Using thumb As New Bitmap(64, 48), g As Graphics = Graphics.FromImage(thumb)
+                m_element.DrawThumbnail(g, 64, 48)
+                e.Graphics.DrawImage(thumb, canvas.Width - 70, 6)
+            End Using
         End Sub
 
         ' Dragging the bottom-right corner resizes the element through its SizeChange.
