@@ -1442,13 +1442,22 @@ Partial Public Class OBJImg
     ''' <summary>
     ''' The src of the exported image: a web address as it is, otherwise the exported copy's path
     ''' relative to WebPath, found as ResizeImageFileForHTML finds it. On a mobile page a much
-    ''' larger picture is named by its resized copy.
+    ''' larger picture is named by its resized copy. Without a file, masks give images/Name_gen_.png.
     ''' </summary>
     Public Function GetImageFilenameForHTML() As String
         Dim lNewFilePath As String = m_filename
-        If m_filename = "" Or m_filename.ToUpper().StartsWith("HTTP") Then Return m_filename
-        If m_filename.IndexOf(m_kernel.WebPath) < 0 Then m_kernel.GetExportName(m_filename, lNewFilePath)
-        If m_kernel.isjQueryMobileVersion() Then lNewFilePath = GenerateSmallerImage(lNewFilePath)
+        If m_filename = "" And m_masks.Count() > 0 Then
+            ' A picture built from masks is the bitmap that ReGenerate draws, saved under a _gen_
+            ' name as Load knows generated pictures.
+            ReGenerate()
+            lNewFilePath = IO.Path.Combine(m_kernel.WebPath, "images", ObjectName & "_gen_.png")
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(lNewFilePath))
+            m_bmp.GetCopyBitmap().Save(lNewFilePath, Imaging.ImageFormat.Png)
+        Else
+            If m_filename = "" Or m_filename.ToUpper().StartsWith("HTTP") Then Return m_filename
+            If m_filename.IndexOf(m_kernel.WebPath) < 0 Then m_kernel.GetExportName(m_filename, lNewFilePath)
+            If m_kernel.isjQueryMobileVersion() Then lNewFilePath = GenerateSmallerImage(lNewFilePath)
+        End If
         Return lNewFilePath.Substring(lNewFilePath.IndexOf(m_kernel.WebPath) + m_kernel.WebPath.Length).TrimStart("\"c, "/"c).Replace("\", "/")
     End Function
 

@@ -142,12 +142,14 @@ Namespace LMHypKernelWrp10
             If h = 0 Then h = 100
         End Sub
 
-        ' Copies a local file from outside the project into ProjectFolder\folder, keeping its name.
-        Public Sub ImportFileToProject(ByVal filename As String, ByVal folder As String)
+        ' Copies a local file from outside the project into ProjectFolder\folder, keeping its name,
+        ' and points filename at the copy.
+        Public Sub ImportFileToProject(ByRef filename As String, ByVal folder As String)
             If filename = "" OrElse IsWeb(filename) OrElse Not File.Exists(filename) OrElse IsUnder(filename, ProjectFolder) Then Exit Sub
             Dim dir As String = Path.Combine(ProjectFolder, folder)
             Directory.CreateDirectory(dir)
             File.Copy(filename, Path.Combine(dir, Path.GetFileName(filename)), True)
+            filename = Path.Combine(dir, Path.GetFileName(filename))
         End Sub
 
         ' 1: web address (newpath = filename); 0: already under WebPath (newpath = filename);

@@ -93,7 +93,11 @@ Namespace HostStandIn
                 AddHandler link.TextChanged, Sub() m_objwrp.Link.LinkTo = link.Text
                 m_UcElement.TabLink.Controls.Add(link)
             End If
-            m_UcElement.TabProperties.Controls.Add(New PropertyGrid With {.Dock = DockStyle.Fill, .SelectedObject = m_element.GetPropertyClass()})
+            Dim grid As New PropertyGrid With {.Dock = DockStyle.Fill, .SelectedObject = m_element.GetPropertyClass()}
+            m_UcElement.TabProperties.Controls.Add(grid)
+            ' As a host does after each change, the position tab and the grid show the element anew.
+            AddHandler m_kernel.Changed, Sub() m_element.SetTabPosition(position)
+            AddHandler m_kernel.Changed, AddressOf grid.Refresh
         End Sub
 
         Private Sub ShowHostTab(ByVal page As TabPage, ByVal setTab As Action(Of Object))

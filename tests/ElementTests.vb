@@ -268,6 +268,7 @@ Public Class ElementTests
         img.Filename = outside
         img.PreSave()
         Assert.True(IO.File.Exists(IO.Path.Combine(Kernel(img).ProjectFolder, "IMAGES", "far.png")))
+        Assert.Equal("IMAGES/far.png", Written(Sub(f) img.Save(f))(0))
 
         Dim mobile As OBJImg = NewImage(True)
         mobile.Filename = Picture(Kernel(mobile).ProjectFolder, "big.jpg", 3000, 2000)

@@ -56,6 +56,11 @@ Public Class TabImageTests
 
             Ctl(Of UCLibColorCombo)(win, "UcLibColorCombo1").Controls.OfType(Of ComboBox)().First().SelectedItem = "GlobalColor3"
             Assert.Equal("GlobalColor3", img.m_masks(0).maskcolor.name)
+            win.ExportPage()
+            Dim src As String = IO.File.ReadAllText(IO.Path.Combine(win.m_kernel.WebPath, "index.html")).Split({"src='"}, StringSplitOptions.None)(1).Split("'"c)(0)
+            Using exported As New Bitmap(IO.Path.Combine(win.m_kernel.WebPath, src))
+                Assert.Equal(CLMKernel.Palette("GlobalColor3").ToArgb(), exported.GetPixel(exported.Width \ 2, exported.Height \ 2).ToArgb())
+            End Using
         End Using
     End Sub
 
