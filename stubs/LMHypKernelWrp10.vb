@@ -147,9 +147,10 @@ Namespace LMHypKernelWrp10
         Public Sub ImportFileToProject(ByRef filename As String, ByVal folder As String)
             If filename = "" OrElse IsWeb(filename) OrElse Not File.Exists(filename) OrElse IsUnder(filename, ProjectFolder) Then Exit Sub
             Dim dir As String = Path.Combine(ProjectFolder, folder)
+            Dim copy As String = Path.Combine(dir, Path.GetFileName(filename))
             Directory.CreateDirectory(dir)
-            File.Copy(filename, Path.Combine(dir, Path.GetFileName(filename)), True)
-            filename = Path.Combine(dir, Path.GetFileName(filename))
+            File.Copy(filename, copy, True)
+            filename = copy
         End Sub
 
         ' 1: web address (newpath = filename); 0: already under WebPath (newpath = filename);
