@@ -87,7 +87,7 @@ Partial Public Class OBJImg
             m_objectwrp.margin_top = 3
             m_objectwrp.margin_bottom = 3
             m_objectwrp.margin_left = 0
-            m_objectwrp.margin_left = 0
+            m_objectwrp.margin_right = 0
             m_objectwrp.IsFullWidth = 0
             m_objectwrp.NeedContentAlignmentToolbar = CType(-1, LMHypKernelWrp10.CONSTLM.EN_BOOLEAN)
             m_objectwrp.NeedPaddingToolbar = CType(-1, LMHypKernelWrp10.CONSTLM.EN_BOOLEAN)
@@ -541,24 +541,30 @@ Partial Public Class OBJImg
         pa.AddLine(0, 0, Radius, 0)
         pa.AddLine(0, 0, 0, Radius)
         grafx.FillPath(bgbrush, pa)
+        pa.Dispose()
 
         pa = New Drawing2D.GraphicsPath()
         pa.AddArc(wi - 1 - Radius, 0, Radius, Radius, 270, 90)
         pa.AddLine(wi - 1, hi - 1 - Radius, wi - 1, 0)
         pa.AddLine(wi - 1, 0, wi - Radius, 0)
         grafx.FillPath(bgbrush, pa)
+        pa.Dispose()
 
         pa = New Drawing2D.GraphicsPath()
         pa.AddArc(0, hi - 1 - Radius, Radius, Radius, 90, 90)
         pa.AddLine(0, hi - 1 - Radius, 0, hi - 1)
         pa.AddLine(0, hi - 1, Radius, hi - 1)
         grafx.FillPath(bgbrush, pa)
+        pa.Dispose()
 
         pa = New Drawing2D.GraphicsPath()
         pa.AddArc(wi - 1 - Radius, hi - 1 - Radius, Radius, Radius, 0, 90)
         pa.AddLine(wi - 1 - Radius, hi - 1, wi - 1, hi - 1)
         pa.AddLine(wi - 1, hi - 1, wi - 1, hi - 1 - Radius)
         grafx.FillPath(bgbrush, pa)
+        pa.Dispose()
+        bgbrush.Dispose()
+        grafx.Dispose()
 
         Return returnBitmap
     End Function
@@ -614,7 +620,8 @@ Partial Public Class OBJImg
         ' the pixels unchanged.
         grafShadowSmooth.FillPath(brushTransp, path)
         grafShadowSmooth.CompositingMode = Drawing2D.CompositingMode.SourceOver
-
+        grafShadowSmooth.Dispose() : grafShadow.Dispose() : bmpShadow.Dispose() : graf3.Dispose() : bmp3.Dispose()
+        brushTransp.Dispose() : brush2.Dispose() : path.Dispose() : path2.Dispose() : transformation.Dispose()
 
         Return bmpShadowSmooth
     End Function
@@ -916,6 +923,7 @@ Partial Public Class OBJImg
             If m_shadow_check Then
                 bmpShadow = BuildShadow(w, h)
                 graf.DrawImage(bmpShadow, x, y)
+                bmpShadow.Dispose()
             End If
 
             If m_border_radius_check Or m_shadow_check Then
@@ -933,8 +941,11 @@ Partial Public Class OBJImg
                 ' border, Draw2 rounds only the stroked path.
                 If m_border_radius_check And m_border_style = 0 Then
                     Dim roundbmp As CBmp
-                    roundbmp = MakeRoundedCorners(m_bmp.GetCopyBitmap, m_border_radius, w2, h2)
+                    Dim copybmp As Bitmap = m_bmp.GetCopyBitmap
+                    roundbmp = MakeRoundedCorners(copybmp, m_border_radius, w2, h2)
                     Draw2(graf, roundbmp, x, y, w2, h2)
+                    copybmp.Dispose()
+                    roundbmp.Dispose()
                 Else
                     Draw2(graf, m_bmp, x, y, w2, h2)
 
@@ -1272,6 +1283,7 @@ Partial Public Class OBJImg
             ' An image at most 240px larger than the limit is not worth resizing. A limit above
             ' 1680 (7 x 240) is past the largest step.
             If ((limitedSizePx + BASESIZE_WIDTH >= inputSizepx) Or limitedSizePx > 1680) Then
+                inputBmp.Dispose()
                 Return filename
             End If
 
@@ -1422,10 +1434,12 @@ Partial Public Class OBJImg
                                         format = System.Drawing.Imaging.ImageFormat.Png
                                 End Select
 
-                                lNewFilePath = lNewFilePath.Substring(0, lNewFilePath.IndexOf(ext)) & ext
+                                lNewFilePath = lNewFilePath.Substring(0, lNewFilePath.LastIndexOf(".")) & ext
                                 outputBmp.Save(lNewFilePath, format)
                                 outputBmp.Dispose()
 
+                            Else
+                                inputBmp.Dispose()
                             End If
 
                         End If

@@ -14,10 +14,10 @@ Public Class TabImage
     Public slang As String
     Dim OpenFile As ClassOpenFile
     ''' <summary>
-    ''' Defaults to False and is set True only in the EndPaletteChanged handlers. Until one of those
-    ''' runs, colour changes do not call ReGenerate.
+    ''' False from a BeginPaletteChanged to its EndPaletteChanged, so that colour changes during a
+    ''' palette change do not call ReGenerate.
     ''' </summary>
-    Private CanRegenerate As Boolean
+    Private CanRegenerate As Boolean = True
 
     Public Sub New()
       InitializeComponent()

@@ -76,6 +76,10 @@ Namespace LMUtilRes10
             m_bmp = Nothing
         End Sub
 
+        Public Sub Dispose()
+            If m_bmp IsNot Nothing Then m_bmp.Dispose()
+        End Sub
+
         ' A w x h picture: the source scaled to the size, then for each mask the shape of its
         ' picture (pixels neither transparent nor white) painted in the mask colour at its alpha.
         Public Sub ApplyMaskColor(ByVal w As Integer, ByVal h As Integer, ByVal masks() As CMask, ByVal srcfilename As String)

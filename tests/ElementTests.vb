@@ -277,6 +277,11 @@ Public Class ElementTests
         Using copy As New Bitmap(IO.Path.Combine(Kernel(mobile).WebPath, "images", "big.jpg"))
             Assert.Equal({532, 355}, {copy.Width, copy.Height})
         End Using
+        mobile.Filename = Picture(Kernel(mobile).ProjectFolder, "BIG.BMP", 3000, 2000)
+        mobile.PreSave()
+        Using copy As New Bitmap(IO.Path.Combine(Kernel(mobile).WebPath, "images", "BIG.png"))
+            Assert.Equal({532, 355}, {copy.Width, copy.Height})
+        End Using
     End Sub
 
     <Fact>

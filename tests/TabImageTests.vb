@@ -56,6 +56,7 @@ Public Class TabImageTests
 
             Ctl(Of UCLibColorCombo)(win, "UcLibColorCombo1").Controls.OfType(Of ComboBox)().First().SelectedItem = "GlobalColor3"
             Assert.Equal("GlobalColor3", img.m_masks(0).maskcolor.name)
+            Assert.Equal(CLMKernel.Palette("GlobalColor3").ToArgb(), img.m_bmp.GetCopyBitmap().GetPixel(5, 5).ToArgb())
             win.ExportPage()
             Dim src As String = IO.File.ReadAllText(IO.Path.Combine(win.m_kernel.WebPath, "index.html")).Split({"src='"}, StringSplitOptions.None)(1).Split("'"c)(0)
             Using exported As New Bitmap(IO.Path.Combine(win.m_kernel.WebPath, src))
