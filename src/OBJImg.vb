@@ -28,7 +28,7 @@ Partial Public Class OBJImg
     Public m_border_radius_check As Boolean = False
     Public m_border_radius As Integer = 10
     Public m_shadow_check As Boolean = False
-    Public m_shadow_hozizontal As Integer = 10
+    Public m_shadow_horizontal As Integer = 10
     Public m_shadow_vertical As Integer = 10
     Public m_shadow_blur As Integer = 5
     Public m_shadowcolor As System.Drawing.Color = System.Drawing.Color.FromArgb(128, 0, 0, 0)
@@ -320,7 +320,7 @@ Partial Public Class OBJImg
                     sv = s.Split(New Char() {" "c})
                     m_border_radius_check = CBool(sv(0))
                     m_border_radius = CInt(sv(1))
-                    m_shadow_hozizontal = CInt(sv(2))
+                    m_shadow_horizontal = CInt(sv(2))
                     m_shadow_vertical = CInt(sv(3))
                     m_shadow_blur = CInt(sv(4))
                     ' Five tokens is the shorter border line. Eight tokens adds style, thickness
@@ -343,7 +343,7 @@ Partial Public Class OBJImg
                 m_border_color = "ARGB:FF000000"
                 m_border_radius_check = False
                 m_border_radius = 10
-                m_shadow_hozizontal = 10
+                m_shadow_horizontal = 10
                 m_shadow_vertical = 10
                 m_shadow_blur = 5
                 m_shadow_check = False
@@ -382,7 +382,7 @@ Partial Public Class OBJImg
 
         ' The click script has to match m_expandonclick before the page is written, because the
         ' exported PopUp function and the OnClick action are generated separately.
-        ExpandPopupSyncroJavscript()
+        ExpandPopupSyncroJavascript()
 
 
         If m_filename = "" Then
@@ -425,7 +425,7 @@ Partial Public Class OBJImg
         End If
 
         'border et shadow----------------
-        fio.WriteString(-CInt(m_border_radius_check) & " " & m_border_radius & " " & m_shadow_hozizontal & " " & m_shadow_vertical & " " & m_shadow_blur & " " & m_border_style & " " & m_border_thickness & " " & m_border_color)
+        fio.WriteString(-CInt(m_border_radius_check) & " " & m_border_radius & " " & m_shadow_horizontal & " " & m_shadow_vertical & " " & m_shadow_blur & " " & m_border_style & " " & m_border_thickness & " " & m_border_color)
         ' CInt(True) is -1 in VB, so the negation writes 1 or 0. The border line above uses the
         ' same trick, and CBool in Load reads 1 and 0 back.
         fio.WriteString(-CInt(m_shadow_check) & " " & m_shadowcolor.A & " " & m_shadowcolor.R & " " & m_shadowcolor.G & " " & m_shadowcolor.B)
@@ -452,7 +452,7 @@ Partial Public Class OBJImg
     ''' Keeps "&lt;ObjectName&gt;.PopUp();" in the "&lt;ObjectName&gt;_OnClick" script function
     ''' exactly when m_expandonclick is set. ExportToDHTML defines that PopUp function.
     ''' </summary>
-    Public Sub ExpandPopupSyncroJavscript()
+    Public Sub ExpandPopupSyncroJavascript()
         Dim lfctn As String = ObjectName & "_OnClick"
         Dim lAction As String = ObjectName + ".PopUp();"
 
@@ -580,7 +580,7 @@ Partial Public Class OBJImg
         Dim cboxobj As LMBox.OBJBox = New LMBox.OBJBox
         Dim x, y As Integer
 
-        x = wi - m_shadow_hozizontal
+        x = wi - m_shadow_horizontal
         y = hi - m_shadow_vertical
 
         ' Integer assignment rounds the half-blur. With wi=200, horizontal offset 10 and blur 5, x
@@ -601,7 +601,7 @@ Partial Public Class OBJImg
         Dim brushTransp As System.Drawing.SolidBrush = New SolidBrush(Color.FromArgb(0, 0, 0, 0))
         Dim brush2 As System.Drawing.SolidBrush = New SolidBrush(m_shadowcolor)
         transformation = New System.Drawing.Drawing2D.Matrix
-        transformation.Translate(m_shadow_hozizontal + m_shadow_blur / 2 + 0.5, m_shadow_vertical + m_shadow_blur / 2 + 0.5)
+        transformation.Translate(m_shadow_horizontal + m_shadow_blur / 2 + 0.5, m_shadow_vertical + m_shadow_blur / 2 + 0.5)
 
         bmpShadow = New Bitmap(wi, hi, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
         grafShadow = Graphics.FromImage(bmpShadow)
@@ -932,7 +932,7 @@ Partial Public Class OBJImg
                 ' Shrinking the image by the shadow offsets lets the shadow show on the bottom and
                 ' right. If the shrink would reach zero or less, the full size is kept.
                 If m_shadow_check Then
-                    w2 = w2 - m_shadow_hozizontal
+                    w2 = w2 - m_shadow_horizontal
                     h2 = h2 - m_shadow_vertical
                     If w2 <= 0 Then w2 = w
                     If h2 <= 0 Then h2 = h
@@ -1026,7 +1026,7 @@ Partial Public Class OBJImg
         ' These carry the shadow offsets crossed with their names: the "Hozizontal" one holds the
         ' vertical offset and is subtracted from heights. Both drop to 0 when there is no shadow.
         Dim sizesplitterHozizontal As Integer = m_shadow_vertical
-        Dim sizesplitterVertical As Integer = m_shadow_hozizontal
+        Dim sizesplitterVertical As Integer = m_shadow_horizontal
 
         ' A zero or negative popup size is computed at export by fitting into 800x800.
         If m_PopupW <= 0 Or m_PopupH <= 0 Then
@@ -1100,7 +1100,7 @@ Partial Public Class OBJImg
             Dim shadowcolor As String
             ' The exported shadow always uses alpha 0.5; the alpha of m_shadowcolor is used only
             ' in the editor.
-            shadowcolor = "box-shadow:" & m_shadow_hozizontal & "px " & m_shadow_vertical & "px " & m_shadow_blur & "px rgba(" & m_shadowcolor.R & "," & m_shadowcolor.G & "," & m_shadowcolor.B & ",0.5);"
+            shadowcolor = "box-shadow:" & m_shadow_horizontal & "px " & m_shadow_vertical & "px " & m_shadow_blur & "px rgba(" & m_shadowcolor.R & "," & m_shadowcolor.G & "," & m_shadowcolor.B & ",0.5);"
             strBoxShadow = shadowcolor & "-webkit-" & shadowcolor & "-moz-" & shadowcolor
         Else
             sizesplitterVertical = 0
@@ -1566,7 +1566,7 @@ Partial Public Class OBJImg
         'add the image specitics proprieties
         If (m_expandonclick) Then
             ' Defines the PopUp function that the OnClick action kept by
-            ' ExpandPopupSyncroJavscript calls, opening at the stored popup size.
+            ' ExpandPopupSyncroJavascript calls, opening at the stored popup size.
             fio.WriteString(ObjectName & ".PopUp=new Function(""LMImageOpenPopUp('" & userid & "'," & m_PopupW & "," & m_PopupH & ");"");")
         End If
 
@@ -1581,7 +1581,7 @@ Partial Public Class OBJImg
     ''' Resizes the in-memory bitmap to fit the element box while keeping its ratio. The x and y
     ''' offsets are discarded.
     ''' </summary>
-    Public Sub ResizeBMPFormMemmory()
+    Public Sub ResizeBMPFromMemory()
         Dim x As Integer = 0, y As Integer = 0
         Dim w As Integer = m_objectwrp.w
         Dim h As Integer = m_objectwrp.h
@@ -1601,14 +1601,14 @@ Partial Public Class OBJImg
                 m_bmp = New CBmp(pFilename)
                 ' A freshly loaded bitmap is resized only when it differs from the element size.
                 If (m_bmp.Width <> m_objectwrp.w) Or (m_bmp.Height <> m_objectwrp.h) Then
-                    ResizeBMPFormMemmory()
+                    ResizeBMPFromMemory()
                 End If
                 Exit Sub
             End If
             If (m_bmp.Width <> m_objectwrp.w) Or (m_bmp.Height <> m_objectwrp.h) Then
                 m_bmp.Clear()
                 m_bmp = New CBmp(pFilename)
-                ResizeBMPFormMemmory()
+                ResizeBMPFromMemory()
             End If
             Exit Sub
         End If
@@ -1682,7 +1682,7 @@ Partial Public Class OBJImg
         img.m_border_radius_check = img2.m_border_radius_check
         img.m_border_radius = img2.m_border_radius
         img.m_shadow_check = img2.m_shadow_check
-        img.m_shadow_hozizontal = img2.m_shadow_hozizontal
+        img.m_shadow_horizontal = img2.m_shadow_horizontal
         img.m_shadow_vertical = img2.m_shadow_vertical
         img.m_shadow_blur = img2.m_shadow_blur
         img.m_shadowcolor = img2.m_shadowcolor

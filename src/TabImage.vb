@@ -472,7 +472,7 @@ Public Class TabImage
       m_kernel.PushUndoModifyObject(m_objwrp, False)
       ' Stores 1 for checked and 0 for unchecked, since a VB True converts to -1.
       m_img.m_expandonclick = -chkExpandOnClick.Checked
-      m_img.ExpandPopupSyncroJavscript()
+      m_img.ExpandPopupSyncroJavascript()
       m_kernel.ReflectSizeChange(m_objwrp.objectname)
     End Sub
 

@@ -377,8 +377,8 @@ Public Class ElementTests
         Dim k As CLMKernel = Kernel(img)
         k.LMScript = "function Img1_OnClick()" & vbLf & "{" & vbLf & "other();" & vbLf & "}" & vbLf
         img.m_expandonclick = True
-        img.ExpandPopupSyncroJavscript()
-        img.ExpandPopupSyncroJavscript()
+        img.ExpandPopupSyncroJavascript()
+        img.ExpandPopupSyncroJavascript()
         Assert.Equal(1, k.LMScript.Split({"Img1.PopUp();"}, StringSplitOptions.None).Length - 1)
         Assert.Contains("other();", k.LMScript)
         img.m_PopupW = 80 : img.m_PopupH = 60
@@ -387,7 +387,7 @@ Public Class ElementTests
         Assert.Equal("<div id='Img1PopUp'>", Written(Sub(f) img.ExportHTMLLayoutObjectPre(f, "", "", "", "Img1", tab))(0))
         Assert.Equal("Img1.PopUp=new Function(""LMImageOpenPopUp('Img1',80,60);"");", Written(Sub(f) img.ExportToDHTML(f, "Img1", "'Img1'"))(2))
         img.m_expandonclick = False
-        img.ExpandPopupSyncroJavscript()
+        img.ExpandPopupSyncroJavascript()
         Assert.DoesNotContain("PopUp", k.LMScript)
         Assert.Contains("other();", k.LMScript)
     End Sub
