@@ -1020,13 +1020,13 @@ Partial Public Class OBJImg
     End Sub
 
     Public Overrides Function ExportCSSObject(ByVal fio As KernFileIO.KernFileIO, ByVal strCSSObj As String, ByVal strCSSFrame As String, ByVal userid As String, ByVal zindex As Integer, ByVal visible As Boolean, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer) As Boolean
-        Dim nPaddintTop As Integer, nPaddingLeft As Integer, nPaddingRight As Integer, nPaddingBottom As Integer
-        Dim strPositionStatic, strBorder, strBorderRadius, strBoxShadow As String
+        Dim nPaddingTop As Integer, nPaddingLeft As Integer, nPaddingRight As Integer, nPaddingBottom As Integer
+        Dim strPositionAbsolute, strBorder, strBorderRadius, strBoxShadow As String
         Dim sizesplitter As Integer
-        ' These carry the shadow offsets crossed with their names: the "Hozizontal" one holds the
-        ' vertical offset and is subtracted from heights. Both drop to 0 when there is no shadow.
-        Dim sizesplitterHozizontal As Integer = m_shadow_vertical
-        Dim sizesplitterVertical As Integer = m_shadow_horizontal
+        ' The shadow offsets, subtracted from the widths and heights. Both drop to 0 when there is
+        ' no shadow.
+        Dim sizesplitterVertical As Integer = m_shadow_vertical
+        Dim sizesplitterHorizontal As Integer = m_shadow_horizontal
 
         ' A zero or negative popup size is computed at export by fitting into 800x800.
         If m_PopupW <= 0 Or m_PopupH <= 0 Then
@@ -1038,14 +1038,13 @@ Partial Public Class OBJImg
 
         End If
 
-        strPositionStatic = ""
-        strPositionStatic = "position: absolute;"
+        strPositionAbsolute = "position: absolute;"
 
-        nPaddintTop = 0
+        nPaddingTop = 0
         nPaddingRight = 0
         nPaddingLeft = 0
         nPaddingBottom = 0
-        GetPadding(nPaddintTop, nPaddingRight, nPaddingLeft, nPaddingBottom)
+        GetPadding(nPaddingTop, nPaddingRight, nPaddingLeft, nPaddingBottom)
 
         sizesplitter = 0
         strBorder = "border:0px;"
@@ -1097,21 +1096,21 @@ Partial Public Class OBJImg
 
         strBoxShadow = ""
         If (m_shadow_check) Then
-            Dim shadowcolor As String
+            Dim boxShadow_str As String
             ' The exported shadow always uses alpha 0.5; the alpha of m_shadowcolor is used only
             ' in the editor.
-            shadowcolor = "box-shadow:" & m_shadow_horizontal & "px " & m_shadow_vertical & "px " & m_shadow_blur & "px rgba(" & m_shadowcolor.R & "," & m_shadowcolor.G & "," & m_shadowcolor.B & ",0.5);"
-            strBoxShadow = shadowcolor & "-webkit-" & shadowcolor & "-moz-" & shadowcolor
+            boxShadow_str = "box-shadow:" & m_shadow_horizontal & "px " & m_shadow_vertical & "px " & m_shadow_blur & "px rgba(" & m_shadowcolor.R & "," & m_shadowcolor.G & "," & m_shadowcolor.B & ",0.5);"
+            strBoxShadow = boxShadow_str & "-webkit-" & boxShadow_str & "-moz-" & boxShadow_str
         Else
+            sizesplitterHorizontal = 0
             sizesplitterVertical = 0
-            sizesplitterHozizontal = 0
         End If
 
 
         'image popup
         If Not m_kernel.isjQueryMobileVersion() And m_expandonclick Then
             fio.WriteString("#" & userid & "PopUp {display:none;overflow:hidden;z-index:999}")
-            fio.WriteString("#" & userid & "PopUpInner {" & strPositionStatic & "width:" & m_PopupW.ToString() & "px;height:" & m_PopupH.ToString() & "px;border:0px;overflow:hidden;}")
+            fio.WriteString("#" & userid & "PopUpInner {" & strPositionAbsolute & "width:" & m_PopupW.ToString() & "px;height:" & m_PopupH.ToString() & "px;border:0px;overflow:hidden;}")
         End If
 
 
@@ -1143,7 +1142,7 @@ Partial Public Class OBJImg
         MyBase.ExportCSSObject(fio, strCSSObj, strCSSFrame, userid, zindex, visible, x, y, w, h)
 
         If m_kernel.isjQueryMobileVersion Then
-            Dim sLeft, [sTop], strOtherProperties, strSize, leftPosition, topPosition As String
+            Dim sLeft, [sTop], strOtherProperties, strSize, strHeight, strInnerStyle As String
             Dim wRatio As Double
             Dim hRatio As Double
 
@@ -1153,78 +1152,77 @@ Partial Public Class OBJImg
             wRatio = w / m_bmp.Width
             hRatio = h / m_bmp.Height
             strSize = "width:" & m_bmp.Width & "px;"
-            leftPosition = "height:" & m_bmp.Height & "px;"
+            strHeight = "height:" & m_bmp.Height & "px;"
             strOtherProperties = " box-sizing: border-box; -moz-box-sizing: border-box; -webkit-box-sizing: border-box; "
-            topPosition = ""
+            strInnerStyle = ""
 
             ' The ratios scale the native bitmap size. BESTFIT and MAXWIDTH take the smaller
             ' ratio, so the image fits inside; ZOOM takes the larger, so it covers. For a 600x400
             ' image in 300x300: fit gives 300x200 with top 50, cover gives 450x300 with left -75.
-            ' leftPosition carries the height declaration.
             Select Case m_imageSizing
                 Case IMAGE_SIZING.NONE
-                    topPosition += ""
+                    strInnerStyle += ""
 
 
                 Case IMAGE_SIZING.BESTFIT
                     If wRatio <= hRatio Then
-                        strSize = "width:" & w - sizesplitterVertical & "px;"
-                        leftPosition = "height:" & (m_bmp.Height * wRatio) - sizesplitterHozizontal & "px;"
+                        strSize = "width:" & w - sizesplitterHorizontal & "px;"
+                        strHeight = "height:" & (m_bmp.Height * wRatio) - sizesplitterVertical & "px;"
 
                         [sTop] = "top:" & (h - (m_bmp.Height * wRatio)) / 2 & "px;"
                     Else
-                        strSize = "width:" & (m_bmp.Width * hRatio) - sizesplitterVertical & "px;"
-                        leftPosition = "height:" & h - sizesplitterHozizontal & "px;"
+                        strSize = "width:" & (m_bmp.Width * hRatio) - sizesplitterHorizontal & "px;"
+                        strHeight = "height:" & h - sizesplitterVertical & "px;"
 
                         sLeft = "left:" & (w - (m_bmp.Width * hRatio)) / 2 & "px;"
                     End If
-                    topPosition += "margin:0 auto;display:block;"
+                    strInnerStyle += "margin:0 auto;display:block;"
 
                 Case IMAGE_SIZING.STRETCH
                     If m_objectwrp.IsFullWidth <> 0 Then
                         strSize = "width:100%;"
                     Else
-                        strSize = "width:" & w - sizesplitterVertical & "px;"
+                        strSize = "width:" & w - sizesplitterHorizontal & "px;"
                     End If
 
-                    leftPosition = "height:" & h - sizesplitterHozizontal & "px;"
+                    strHeight = "height:" & h - sizesplitterVertical & "px;"
 
                 Case IMAGE_SIZING.ZOOM
                     If wRatio >= hRatio Then
-                        strSize = "width:" & w - sizesplitterVertical & "px;"
-                        leftPosition = "height:" & (m_bmp.Height * wRatio) - sizesplitterHozizontal & "px;"
+                        strSize = "width:" & w - sizesplitterHorizontal & "px;"
+                        strHeight = "height:" & (m_bmp.Height * wRatio) - sizesplitterVertical & "px;"
 
                         [sTop] = "top:" & (h - (m_bmp.Height * wRatio)) / 2 & "px;"
                     Else
-                        strSize = "width:" & (m_bmp.Width * hRatio) - sizesplitterVertical & "px;"
-                        leftPosition = "height:" & h - sizesplitterHozizontal & "px;"
+                        strSize = "width:" & (m_bmp.Width * hRatio) - sizesplitterHorizontal & "px;"
+                        strHeight = "height:" & h - sizesplitterVertical & "px;"
 
                         sLeft = "left:" & (w - (m_bmp.Width * hRatio)) / 2 & "px;"
                     End If
-                    topPosition += "margin:0 auto;display:block;"
+                    strInnerStyle += "margin:0 auto;display:block;"
 
 
                 Case IMAGE_SIZING.MAXWIDTH
                     If wRatio <= hRatio Then
-                        strSize = "width:" & w - sizesplitterVertical & "px;"
-                        leftPosition = "height:" & (m_bmp.Height * wRatio) - sizesplitterHozizontal & "px;"
+                        strSize = "width:" & w - sizesplitterHorizontal & "px;"
+                        strHeight = "height:" & (m_bmp.Height * wRatio) - sizesplitterVertical & "px;"
 
                         [sTop] = "top:" & (h - (m_bmp.Height * wRatio)) / 2 & "px;"
                     Else
-                        strSize = "width:" & (m_bmp.Width * hRatio) - sizesplitterVertical & "px;"
-                        leftPosition = "height:" & h - sizesplitterHozizontal & "px;"
+                        strSize = "width:" & (m_bmp.Width * hRatio) - sizesplitterHorizontal & "px;"
+                        strHeight = "height:" & h - sizesplitterVertical & "px;"
 
                         sLeft = "left:" & (w - (m_bmp.Width * hRatio)) / 2 & "px;"
                     End If
-                    topPosition += "margin:0 auto;display:block;"
+                    strInnerStyle += "margin:0 auto;display:block;"
             End Select
 
-            topPosition = (topPosition & strSize & leftPosition & strPositionStatic & [sTop] & sLeft & strBorder & strBorderRadius & strBoxShadow & strOtherProperties)
-            fio.WriteString("#" & userid & "Inner {" & topPosition & "}")
+            strInnerStyle = (strInnerStyle & strSize & strHeight & strPositionAbsolute & [sTop] & sLeft & strBorder & strBorderRadius & strBoxShadow & strOtherProperties)
+            fio.WriteString("#" & userid & "Inner {" & strInnerStyle & "}")
         Else
             ' The content size subtracts the border and shadow allowances, so border and shadow
             ' stay within the element box.
-            fio.WriteString("#" & userid & "Inner {" & strPositionStatic & "width:" & (w - sizesplitter - sizesplitterVertical).ToString() & "px;height:" & (h - sizesplitter - sizesplitterHozizontal).ToString() & "px;" & strBorder & strBorderRadius & strBoxShadow & "}")
+            fio.WriteString("#" & userid & "Inner {" & strPositionAbsolute & "width:" & (w - sizesplitter - sizesplitterHorizontal).ToString() & "px;height:" & (h - sizesplitter - sizesplitterVertical).ToString() & "px;" & strBorder & strBorderRadius & strBoxShadow & "}")
         End If
 
         Return True
