@@ -1263,35 +1263,35 @@ Partial Public Class OBJImg
             End If
 
             Dim ratio As Double = inputBmp.Width / inputBmp.Height
-            Dim isLimiteandeInWidth As Boolean = False
+            Dim isLimitedInHeight As Boolean = False
             Dim limitedSizePx As Integer = 0, inputSizepx As Integer = 0
 
             ' Portrait or square images are limited by the element width against the image width.
             ' Landscape images are limited by the element height against the image height.
             If ratio <= 1.0 Then
-                isLimiteandeInWidth = False
+                isLimitedInHeight = False
                 limitedSizePx = m_objectwrp.w 'limite max alorsqu il est mobile.... on utilse width au lieu de height dans ce cas
                 inputSizepx = inputBmp.Width
             Else
-                isLimiteandeInWidth = True
+                isLimitedInHeight = True
                 limitedSizePx = m_objectwrp.h 'limite max alorsqu il est mobile.... on utilse width au lieu de height dans ce cas
                 inputSizepx = inputBmp.Height
             End If
 
-            ' An image at most 240px larger than the limit is not worth resizing. A limit above
-            ' 1680 (7 x 240) is past the largest step.
-            If ((limitedSizePx + BASESIZE_WIDTH >= inputSizepx) Or limitedSizePx > 1680) Then
+            ' An image at most one step larger than the limit is not worth resizing. A limit above
+            ' the largest step is left as it is.
+            If ((limitedSizePx + BASESIZE_WIDTH >= inputSizepx) Or limitedSizePx > NumberOfResize * BASESIZE_WIDTH) Then
                 inputBmp.Dispose()
                 Return filename
             End If
 
             Dim sizeInPx As Integer = 0
-            Dim suffix As String = ""
+            Dim smallerFilename As String = ""
             'on boucle pour arrondir par defaut
             For i = NumberOfResize To 1 Step -1
                 If limitedSizePx > BASESIZE_WIDTH * (i - 1) And inputSizepx > BASESIZE_WIDTH * i Then
                     sizeInPx = BASESIZE_WIDTH * i
-                    suffix = filename.Substring(0, filename.LastIndexOf(".")) & SIZE_STRING & i
+                    smallerFilename = filename.Substring(0, filename.LastIndexOf(".")) & SIZE_STRING & i
                     Exit For
                 End If
             Next
@@ -1301,7 +1301,7 @@ Partial Public Class OBJImg
                 Dim width As Integer = 0
                 Dim height As Integer = 0
 
-                If isLimiteandeInWidth Then
+                If isLimitedInHeight Then
                     height = sizeInPx
                     width = sizeInPx * ratio
                 Else
@@ -1311,13 +1311,13 @@ Partial Public Class OBJImg
 
                 'compute thumbnail
                 Dim outputBmp As Bitmap
-                Dim szCurrent As Graphics
+                Dim grafOutput As Graphics
                 outputBmp = New Bitmap(width, height)
-                szCurrent = Graphics.FromImage(outputBmp)
-                szCurrent.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-                szCurrent.DrawImage(inputBmp, New Rectangle(0, 0, width, height), New Rectangle(0, 0, inputBmp.Width, inputBmp.Height), GraphicsUnit.Pixel)
+                grafOutput = Graphics.FromImage(outputBmp)
+                grafOutput.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+                grafOutput.DrawImage(inputBmp, New Rectangle(0, 0, width, height), New Rectangle(0, 0, inputBmp.Width, inputBmp.Height), GraphicsUnit.Pixel)
 
-                szCurrent.Dispose()
+                grafOutput.Dispose()
                 inputBmp.Dispose()
                 Dim ext_tmp As String
                 Dim format = System.Drawing.Imaging.ImageFormat.Png
@@ -1333,12 +1333,12 @@ Partial Public Class OBJImg
                         format = System.Drawing.Imaging.ImageFormat.Png
                 End Select
 
-                suffix = suffix & ext_tmp
-                outputBmp.Save(suffix, format)
+                smallerFilename = smallerFilename & ext_tmp
+                outputBmp.Save(smallerFilename, format)
                 outputBmp.Dispose()
 
                 'relative webpath a recalculer
-                Return suffix
+                Return smallerFilename
 
             End If
 
@@ -1359,8 +1359,7 @@ Partial Public Class OBJImg
         Try
             If m_filename <> "" Then
                 Dim lFileLocation As Integer = (New LMUtilCOM10.CLMUtilClass()).GetFileLocation(m_filename)
-                ' 1 and 4 are the disk-location values named GFL_LOCAL and GFL_UNC below.
-                If lFileLocation = 1 Or lFileLocation = 4 Then
+                If lFileLocation = GFL_LOCAL Or lFileLocation = GFL_UNC Then
 
 
                     fi = New System.IO.FileInfo(m_filename)
@@ -1376,7 +1375,6 @@ Partial Public Class OBJImg
                             ' Export strategies 0 and 1 leave lNewFilePath as the kernel returned
                             ' it, without copying.
                             If lExportStrategy <> 0 And lExportStrategy <> 1 Then
-                                lNewFilePath = lNewFilePath
                                 fi = New System.IO.FileInfo(lNewFilePath)
                                 IO.Directory.CreateDirectory(fi.DirectoryName)
                                 Dim sendCopy As Boolean = False
@@ -1404,8 +1402,8 @@ Partial Public Class OBJImg
                             Dim scaleToDiagonalPx As Integer = imgOutputSizes(m_imgOutputSize)
                             Dim inputBmp As Bitmap = New Bitmap(lNewFilePath)
                             'The larger the diagonal, the better the resolution
-                            Dim inputDiagnalPx As Integer = Math.Sqrt((inputBmp.Width ^ 2) + (inputBmp.Height ^ 2))
-                            Dim ratioDiagonal As Double = scaleToDiagonalPx / inputDiagnalPx
+                            Dim inputDiagonalPx As Integer = Math.Sqrt((inputBmp.Width ^ 2) + (inputBmp.Height ^ 2))
+                            Dim ratioDiagonal As Double = scaleToDiagonalPx / inputDiagonalPx
 
                             ' A ratio of 1 or more would enlarge the image, so only shrinking
                             ' happens.
@@ -1414,12 +1412,12 @@ Partial Public Class OBJImg
                                 Dim width As Integer = inputBmp.Width * ratioDiagonal
                                 Dim height As Integer = inputBmp.Height * ratioDiagonal
                                 Dim outputBmp As Bitmap
-                                Dim szCurrent As Graphics
+                                Dim grafOutput As Graphics
                                 outputBmp = New Bitmap(width, height)
-                                szCurrent = Graphics.FromImage(outputBmp)
-                                szCurrent.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-                                szCurrent.DrawImage(inputBmp, New Rectangle(0, 0, width, height), New Rectangle(0, 0, inputBmp.Width, inputBmp.Height), GraphicsUnit.Pixel)
-                                szCurrent.Dispose()
+                                grafOutput = Graphics.FromImage(outputBmp)
+                                grafOutput.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+                                grafOutput.DrawImage(inputBmp, New Rectangle(0, 0, width, height), New Rectangle(0, 0, inputBmp.Width, inputBmp.Height), GraphicsUnit.Pixel)
+                                grafOutput.Dispose()
                                 inputBmp.Dispose()
 
 
