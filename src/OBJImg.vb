@@ -328,7 +328,7 @@ Partial Public Class OBJImg
                     If sv.Count > 5 Then
                         m_border_style = CInt(sv(5))
                         m_border_thickness = CInt(sv(6))
-                        m_border_color = CStr(sv(7))
+                        m_border_color = sv(7)
                     End If
 
                     fio.LoadStringW(s)
@@ -574,8 +574,8 @@ Partial Public Class OBJImg
     ''' drawn afterwards sits on top.
     ''' </summary>
     Public Function BuildShadow(wi As Integer, hi As Integer) As Bitmap
-        Dim bmp3, bmpShadow, bmpShadowSmooth As Bitmap
-        Dim graf3, grafShadow, grafShadowSmooth As Graphics
+        Dim bmpShadow, bmpShadowSmooth As Bitmap
+        Dim grafShadow, grafShadowSmooth As Graphics
         Dim transformation As Drawing2D.Matrix
         Dim cboxobj As LMBox.OBJBox = New LMBox.OBJBox
         Dim x, y As Integer
@@ -594,9 +594,6 @@ Partial Public Class OBJImg
         path = New System.Drawing.Drawing2D.GraphicsPath
 
         cboxobj.AddRoundRect(path, 0, 0, x, y, CDbl(shadowradius + 1))
-
-        bmp3 = New Bitmap(wi, hi, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
-        graf3 = Graphics.FromImage(bmp3)
 
         Dim brushTransp As System.Drawing.SolidBrush = New SolidBrush(Color.FromArgb(0, 0, 0, 0))
         Dim brush2 As System.Drawing.SolidBrush = New SolidBrush(m_shadowcolor)
@@ -620,7 +617,7 @@ Partial Public Class OBJImg
         ' the pixels unchanged.
         grafShadowSmooth.FillPath(brushTransp, path)
         grafShadowSmooth.CompositingMode = Drawing2D.CompositingMode.SourceOver
-        grafShadowSmooth.Dispose() : grafShadow.Dispose() : bmpShadow.Dispose() : graf3.Dispose() : bmp3.Dispose()
+        grafShadowSmooth.Dispose() : grafShadow.Dispose() : bmpShadow.Dispose()
         brushTransp.Dispose() : brush2.Dispose() : path.Dispose() : path2.Dispose() : transformation.Dispose()
 
         Return bmpShadowSmooth
@@ -1658,33 +1655,30 @@ Partial Public Class OBJImg
     End Function
 
     Public Overrides Sub CopyFrom(ByVal obj As KernelManageObject.CLMManageObject)
-        Dim img, img2 As OBJImg
+        Dim source As OBJImg = CType(obj, OBJImg)
 
-        img2 = CType(obj, OBJImg)
-        img = Me
-
-        img.m_filename = img2.m_filename
-        img.m_keepratio = img2.m_keepratio
-        img.m_expandonclick = img2.m_expandonclick
-        img.m_srcfilename = img2.m_srcfilename
-        img.m_PopupW = img2.m_PopupW
-        img.m_PopupH = img2.m_PopupH
+        m_filename = source.m_filename
+        m_keepratio = source.m_keepratio
+        m_expandonclick = source.m_expandonclick
+        m_srcfilename = source.m_srcfilename
+        m_PopupW = source.m_PopupW
+        m_PopupH = source.m_PopupH
         ' The array and m_bmp are shared with the source object. The Filename setter and Load give
         ' this object its own mask array by replacing it rather than editing entries.
-        img.m_masks = img2.m_masks
-        img.m_border_style = img2.m_border_style
-        img.m_border_thickness = img2.m_border_thickness
-        img.m_border_color = img2.m_border_color
-        img.m_border_radius_check = img2.m_border_radius_check
-        img.m_border_radius = img2.m_border_radius
-        img.m_shadow_check = img2.m_shadow_check
-        img.m_shadow_horizontal = img2.m_shadow_horizontal
-        img.m_shadow_vertical = img2.m_shadow_vertical
-        img.m_shadow_blur = img2.m_shadow_blur
-        img.m_shadowcolor = img2.m_shadowcolor
-        img.m_imageSizing = img2.m_imageSizing
-        img.m_imgOutputSize = img2.m_imgOutputSize
-        img.m_bmp = img2.m_bmp
+        m_masks = source.m_masks
+        m_border_style = source.m_border_style
+        m_border_thickness = source.m_border_thickness
+        m_border_color = source.m_border_color
+        m_border_radius_check = source.m_border_radius_check
+        m_border_radius = source.m_border_radius
+        m_shadow_check = source.m_shadow_check
+        m_shadow_horizontal = source.m_shadow_horizontal
+        m_shadow_vertical = source.m_shadow_vertical
+        m_shadow_blur = source.m_shadow_blur
+        m_shadowcolor = source.m_shadowcolor
+        m_imageSizing = source.m_imageSizing
+        m_imgOutputSize = source.m_imgOutputSize
+        m_bmp = source.m_bmp
     End Sub
 
     Public m_bmp As New CBmp
@@ -1894,7 +1888,6 @@ Partial Public Class OBJImg
     Protected Overrides Sub ApplyPropertyBagToObject(ByRef jsonDataContent As LitJson.JsonData)
         ''propertyBag link
         MyBase.ApplyPropertyBagToObject(jsonDataContent)
-        Dim defValue As String = ""
 
         Try
             If (jsonDataContent.ContainsKey("imgFile") AndAlso CStr(jsonDataContent("imgFile")) <> "NULL") Then
@@ -1917,11 +1910,11 @@ Partial Public Class OBJImg
                     Dim indexTmpMasks As Integer
                     For indexTmpMasks = 0 To tmpMasks.Length - 1
                         tmpMasks(indexTmpMasks) = New CMask()
-                        Dim maskfile As String = CStr(masksJSON(indexTmpMasks)("mskFile").ToString())
+                        Dim maskfile As String = masksJSON(indexTmpMasks)("mskFile").ToString()
                         ' Only the mask's file name is kept, and it is resolved under ./masks/
                         ' whatever folder the property bag gave.
                         tmpMasks(indexTmpMasks).filename = m_kernel.FileToAbsolutePath("./masks/" & System.IO.Path.GetFileName(maskfile))
-                        Dim colorName As String = CStr(masksJSON(indexTmpMasks)("color").ToString())
+                        Dim colorName As String = masksJSON(indexTmpMasks)("color").ToString()
                         Dim alpha As Double
                         Dim r As Integer, g As Integer, b As Integer, alpha_i As Integer
                         m_kernel.FindColorInPalette(colorName, alpha, r, g, b, alpha_i, 0)

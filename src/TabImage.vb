@@ -269,9 +269,7 @@ Public Class TabImage
         panMaskColors.Visible = True
       End If
 
-      Dim strFilename As String
       For i = 0 To count - 1
-        strFilename = m_img.m_masks(i).filename
         col = m_img.m_masks(i).maskcolor.name
         Select Case i
           Case 0
