@@ -457,28 +457,28 @@ Partial Public Class OBJImg
         Dim lAction As String = ObjectName + ".PopUp();"
 
         Dim alist() As String
-        Dim alistCnt As Integer = -1, amodif As Boolean
+        Dim alistCnt As Integer = -1, lActionFound As Boolean
 
         m_scriptparser.GetEventActionInFunction(m_kernel.LMScript, lfctn, alist)
 
         If m_expandonclick Then
             'on verifie par rapport aux actions visuelles -> expand sur this.click
             'on verifie que l'action existe dans le script
-            amodif = False
+            lActionFound = False
             If alist Is Nothing Then
                 alistCnt = 0
             Else
                 For Each str As String In alist
                     If str = lAction Then
-                        amodif = True
+                        lActionFound = True
                         Exit For
                     End If
                 Next
 
-                If amodif = False Then alistCnt = alist.Count
+                If lActionFound = False Then alistCnt = alist.Count
             End If
 
-            If amodif = False Then
+            If lActionFound = False Then
                 ' With no existing list alistCnt is 0, so this makes a one-element array holding
                 ' only the popup action. Otherwise the action is appended after the existing ones.
                 ReDim Preserve alist(alistCnt)
@@ -488,16 +488,16 @@ Partial Public Class OBJImg
         Else
             'on verifie par rapport aux actions visuelles -> expand sur this.click
             'on verifie que l'action existe dans le script
-            amodif = False
+            lActionFound = False
             If Not alist Is Nothing Then
                 For Each str As String In alist
                     If str = lAction Then
-                        amodif = True
+                        lActionFound = True
                         Exit For
                     End If
                 Next
 
-                If amodif = True Then
+                If lActionFound = True Then
                     Dim Idx, Idx2 As Integer
                     Idx = 0
                     Idx2 = 0
@@ -761,15 +761,15 @@ Partial Public Class OBJImg
                 wpen.DashStyle = Drawing2D.DashStyle.Solid
                 Dim py As Integer
                 Dim li, hi2 As Integer
-                Dim p As Integer
+                Dim px As Integer
                 py = Int(yi + m_border_thickness / 2)
-                p = Int(xi + m_border_thickness / 2)
+                px = Int(xi + m_border_thickness / 2)
                 li = Int(wi - m_border_thickness)
                 hi2 = Int(hi - m_border_thickness)
 
                 'dessin du path
                 path = New System.Drawing.Drawing2D.GraphicsPath
-                AddRoundRect(path, p, py, li, hi2, r)
+                AddRoundRect(path, px, py, li, hi2, r)
                 graf.DrawPath(wpen, path)
             Case 2  'point√©
                 Dim wpen As Pen
@@ -778,15 +778,15 @@ Partial Public Class OBJImg
                 wpen.DashCap = Drawing2D.DashCap.Round
                 Dim py As Integer
                 Dim li, hi2 As Integer
-                Dim p As Integer
+                Dim px As Integer
                 py = Int(yi + m_border_thickness / 2)
-                p = Int(xi + m_border_thickness / 2)
+                px = Int(xi + m_border_thickness / 2)
                 li = Int(wi - m_border_thickness)
                 hi2 = Int(hi - m_border_thickness)
 
                 'dessin du path
                 path = New System.Drawing.Drawing2D.GraphicsPath
-                AddRoundRect(path, p, py, li, hi2, r)
+                AddRoundRect(path, px, py, li, hi2, r)
                 graf.DrawPath(wpen, path)
             Case 3
                 Dim wpen As Pen
@@ -794,15 +794,15 @@ Partial Public Class OBJImg
                 wpen.DashStyle = Drawing2D.DashStyle.Dash
                 Dim py As Integer
                 Dim li, hi2 As Integer
-                Dim p As Integer
+                Dim px As Integer
                 py = Int(yi + m_border_thickness / 2)
-                p = Int(xi + m_border_thickness / 2)
+                px = Int(xi + m_border_thickness / 2)
                 li = Int(wi - m_border_thickness)
                 hi2 = Int(hi - m_border_thickness)
 
                 'dessin du path
                 path = New System.Drawing.Drawing2D.GraphicsPath
-                AddRoundRect(path, p, py, li, hi2, r)
+                AddRoundRect(path, px, py, li, hi2, r)
                 graf.DrawPath(wpen, path)
             Case 4 'double-bordure
                 Dim path2 As System.Drawing.Drawing2D.GraphicsPath

@@ -251,7 +251,7 @@ Public Class TabImage
       If m_objwrp.floating <> 0 Then m_kernel.PlaceFloatingBoxs()
     End Sub
 
-#Region "COMPTIUE AVEC FILES 10"
+#Region "COMPATIBLE AVEC FILES 10"
 
     ''' <summary>
     ''' Only the first two masks get a colour combo. Zero masks hide the whole panel, and one mask
@@ -282,7 +282,7 @@ Public Class TabImage
       Next
     End Sub
 
-    Private Sub UcLibColorComboR1_SettingChanged() Handles UcLibColorCombo1.SettingChanged
+    Private Sub UcLibColorCombo1_SettingChanged() Handles UcLibColorCombo1.SettingChanged
       If Not m_blnInitDone Then Exit Sub
       Dim cols(), fichiers() As String
       Dim i As Integer
@@ -314,7 +314,7 @@ Public Class TabImage
       UpdatePreview()
     End Sub
 
-    Private Sub UcLibColorComboR2_SettingChanged() Handles UcLibColorCombo2.SettingChanged
+    Private Sub UcLibColorCombo2_SettingChanged() Handles UcLibColorCombo2.SettingChanged
       If Not m_blnInitDone Then Exit Sub
       Dim cols(), fichiers() As String
       Dim i As Integer
@@ -447,16 +447,16 @@ Public Class TabImage
     End Sub
 
     Private Sub TextExpHeight_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextExpHeight.LostFocus
-      Dim w As Integer
+      Dim h As Integer
       Try
         If (m_img.m_PopupH = CType(TextExpHeight.Text, Integer)) Then Exit Sub
         m_kernel.PushUndoModifyObject(m_objwrp, False)
         m_img.m_PopupH = CType(TextExpHeight.Text, Integer)
         If chkKeepAspect.Checked Then
-          w = CType(TextExpHeight.Text, Integer)
+          h = CType(TextExpHeight.Text, Integer)
           ' The width follows the element's own ratio. Example: a 200x100 element with popup
           ' height 90 gives Int(90 / 100 * 200) = 180.
-          TextExpWidth.Text = Int(w / m_objwrp.h * m_objwrp.w)
+          TextExpWidth.Text = Int(h / m_objwrp.h * m_objwrp.w)
           m_img.m_PopupW = CType(TextExpWidth.Text, Integer)
         End If
       Catch
@@ -468,8 +468,7 @@ Public Class TabImage
       If Not m_blnInitDone Then Exit Sub
       panelExpandOnClick.Enabled = chkExpandOnClick.Checked
       m_kernel.PushUndoModifyObject(m_objwrp, False)
-      ' Stores 1 for checked and 0 for unchecked, since a VB True converts to -1.
-      m_img.m_expandonclick = -chkExpandOnClick.Checked
+      m_img.m_expandonclick = chkExpandOnClick.Checked
       m_img.ExpandPopupSyncroJavascript()
       m_kernel.ReflectSizeChange(m_objwrp.objectname)
     End Sub
