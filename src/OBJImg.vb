@@ -578,22 +578,23 @@ Partial Public Class OBJImg
         Dim grafShadow, grafShadowSmooth As Graphics
         Dim transformation As Drawing2D.Matrix
         Dim cboxobj As LMBox.OBJBox = New LMBox.OBJBox
-        Dim x, y As Integer
+        Dim shapeWidth, shapeHeight As Integer
 
-        x = wi - m_shadow_horizontal
-        y = hi - m_shadow_vertical
+        shapeWidth = wi - m_shadow_horizontal
+        shapeHeight = hi - m_shadow_vertical
 
-        ' Integer assignment rounds the half-blur. With wi=200, horizontal offset 10 and blur 5, x
-        ' = 190 - 3 = 187. The translate below moves the shape by 13, so it ends exactly at 200.
-        x = x - (m_shadow_blur / 2 + 0.5)
-        y = y - (m_shadow_blur / 2 + 0.5)
+        ' Integer assignment rounds the half-blur. With wi=200, horizontal offset 10 and blur 5,
+        ' shapeWidth = 190 - 3 = 187. The translate below moves the shape by 13, so it ends exactly
+        ' at 200.
+        shapeWidth = shapeWidth - (m_shadow_blur / 2 + 0.5)
+        shapeHeight = shapeHeight - (m_shadow_blur / 2 + 0.5)
 
         Dim path As System.Drawing.Drawing2D.GraphicsPath
         Dim shadowradius As Integer
         If m_border_radius_check = False Then shadowradius = 0 Else shadowradius = m_border_radius
         path = New System.Drawing.Drawing2D.GraphicsPath
 
-        cboxobj.AddRoundRect(path, 0, 0, x, y, CDbl(shadowradius + 1))
+        cboxobj.AddRoundRect(path, 0, 0, shapeWidth, shapeHeight, CDbl(shadowradius + 1))
 
         Dim brushTransp As System.Drawing.SolidBrush = New SolidBrush(Color.FromArgb(0, 0, 0, 0))
         Dim brush2 As System.Drawing.SolidBrush = New SolidBrush(m_shadowcolor)
@@ -1584,14 +1585,12 @@ Partial Public Class OBJImg
 
     Public Overrides Sub ReGenerate()
 
-        Dim pFilename As String
         Dim i As Integer, alpha As Double, red As Integer, green As Integer
         Dim blue As Integer, alpha_i As Integer
 
         If m_filename <> "" Then
-            pFilename = m_filename
             If Not m_bmp.Active() Then
-                m_bmp = New CBmp(pFilename)
+                m_bmp = New CBmp(m_filename)
                 ' A freshly loaded bitmap is resized only when it differs from the element size.
                 If (m_bmp.Width <> m_objectwrp.w) Or (m_bmp.Height <> m_objectwrp.h) Then
                     ResizeBMPFromMemory()
@@ -1600,7 +1599,7 @@ Partial Public Class OBJImg
             End If
             If (m_bmp.Width <> m_objectwrp.w) Or (m_bmp.Height <> m_objectwrp.h) Then
                 m_bmp.Clear()
-                m_bmp = New CBmp(pFilename)
+                m_bmp = New CBmp(m_filename)
                 ResizeBMPFromMemory()
             End If
             Exit Sub
@@ -1873,10 +1872,10 @@ Partial Public Class OBJImg
         ' The extension is lowercased, so matching against the list is case-insensitive.
         Dim ext As String = fi.Extension.ToLower()
         Dim stext As String = ".bmp,.cut,.dcx,.dcm,.dds,.exr,.fits,.fit,.ftx,.hdr,.icns,.ico,.cur,.iff,.iwi,.gif,.jpg,.jpe,.jpeg,.jp2,.lbm,.lif,.mdl,.pal,.pcd,.pcx,.pic,.png,.pbm,.pgm,.pnm,.pnm,.pix,.psd,.psp,.pxr,.raw,.rot,.sgi,.bw,.rgb,.rgba,.texture,.tga,.tif,.tpl,.utx,.wal,.vtf,.wdp,.hdp,.xpm"
-        Dim elem() As String = stext.Split(",")
+        Dim extensions() As String = stext.Split(",")
 
-        For Each t1 In elem
-            If ext = t1 Then
+        For Each supported In extensions
+            If ext = supported Then
                 Return True
             End If
         Next
